@@ -1,0 +1,8 @@
+''' <summary>
+''' One post template of a service.
+''' </summary>
+Public Class XMLTemplate
+    Public ServiceName As String
+    Public SettingName As String
+    Public Tempcontent As String
+End Class

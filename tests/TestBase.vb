@@ -1,0 +1,89 @@
+Imports System.Reflection
+
+''' <summary>
+''' What every test starts from: an empty B_SNS folder beside the test program, the program's shared
+''' state as at start, and a timer that answers message boxes and drives dialogs as a user would.
+''' </summary>
+Public MustInherit Class TestBase
+
+    Protected Shared ReadOnly AppDir As String = frmBlogMain.FilePathSet(Application.StartupPath)
+    Protected Shared ReadOnly ShiftJis As Text.Encoding = Text.Encoding.GetEncoding("shift_jis")
+    ''' <summary>The message boxes shown during the test: caption, a tab, then the text.</summary>
+    Protected ReadOnly Messages As New List(Of String)
+    ''' <summary>The button pressed on every message box.</summary>
+    Protected Answer As DialogResult
+    Protected Main As frmBlogMain
+    Private ReadOnly Handlers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private WithEvents Clock As Timer
+
+    Protected Shared ReadOnly Property Ini As String
+        Get
+            Return frmBlogMain.DirName & Environment.MachineName & "-" & Environment.UserName & "sns.ini"
+        End Get
+    End Property
+
+    <SetUp>
+    Public Sub ResetState()
+        For Each d As String In {"B_SNS", "SNS"}
+            If Directory.Exists(AppDir & d) Then Directory.Delete(AppDir & d, True)
+        Next
+        Directory.CreateDirectory(AppDir & "B_SNS")
+        frmBlogMain.DirName = Application.StartupPath
+        frmBlogMain.BlogItems.Clear()
+        frmBlogMain.picFilePath = Nothing
+        Messages.Clear()
+        Handlers.Clear()
+        Answer = DialogResult.Yes
+        Clock = New Timer With {.Interval = 50}
+        Clock.Start()
+    End Sub
+
+    <TearDown>
+    Public Sub CloseForms()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            f.Close()
+        Next
+        Application.DoEvents()
+        Clock.Dispose()
+    End Sub
+
+    ''' <summary>Starts the program's main window, as My.MyApplication does.</summary>
+    Protected Function OpenMain() As frmBlogMain
+        Main = My.MyProject.Forms.frmBlogMain
+        Main.Show()
+        Application.DoEvents()
+        Return Main
+    End Function
+
+    ''' <summary>Runs action once on the next shown form of type T.</summary>
+    Protected Sub WhenShown(Of T As Form)(action As Action(Of T))
+        Handlers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) action(CType(f, T))))
+    End Sub
+
+    ''' <summary>Answers the next file dialog with path, as a user typing it and pressing Open.</summary>
+    Protected Sub ChooseFile(path As String)
+        Handlers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(Form), Sub(f)
+                                                                                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.Name = "" OrElse c.Visible).Text = path
+                                                                                    f.AcceptButton.PerformClick()
+                                                                                End Sub))
+    End Sub
+
+    Private Sub Clock_Tick(sender As Object, e As EventArgs) Handles Clock.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If Not f.Visible Or f.Tag IsNot Nothing Then Continue For
+            If f.GetType().Name = "MessageBoxForm" Then
+                f.Tag = True
+                Messages.Add(f.Text & vbTab & CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = Answer
+                Continue For
+            End If
+            Dim i As Integer = Handlers.FindIndex(Function(h) h.Key Is f.GetType())
+            If i < 0 Then Continue For
+            Dim action As Action(Of Form) = Handlers(i).Value
+            Handlers.RemoveAt(i)
+            f.Tag = True
+            action(f)
+        Next
+    End Sub
+
+End Class
