@@ -38,6 +38,38 @@ Public MustInherit Class TestBase
         Clock.Start()
     End Sub
 
+    ''' <summary>A setting usable everywhere with, for each (blog, slot, id, user, password), that account.</summary>
+    Protected Shared Function Setting(name As String, ParamArray accounts As Object()()) As XMLDatablg
+        Dim d As New XMLDatablg With {.SettingName = name, .CompName = Environment.MachineName, .UserName = Environment.UserName}
+        For Each a As Object() In accounts
+            d.BlgPerData(CInt(a(0))).Id(CInt(a(1))) = CStr(a(2))
+            d.BlgPerData(CInt(a(0))).UserName(CInt(a(1))) = CStr(a(3))
+            d.BlgPerData(CInt(a(0))).Password(CInt(a(1))) = CStr(a(4))
+        Next
+        Return d
+    End Function
+
+    ''' <summary>Writes settings and templates (service "blog", name, body) into dir's store.</summary>
+    Protected Shared Sub WriteStore(dir As String, settings As XMLDatablg(), ParamArray templates As String()())
+        Dim old As String = frmBlogMain.DirName
+        frmBlogMain.DirName = dir
+        Directory.CreateDirectory(dir)
+        If settings IsNot Nothing Then XMLData.XMLWriter(settings)
+        If templates.Length > 0 Then XMLData.TempWriter(templates.Select(Function(t) New XMLTemplate With {.ServiceName = "blog", .SettingName = t(0), .Tempcontent = t(1)}).ToArray())
+        frmBlogMain.DirName = old
+    End Sub
+
+    ''' <summary>Writes blogStatus.xml beside the program: the seven services on the stand-in at port,
+    ''' JUGEM's endpoint carrying [domain], and the service numbered disabled with right 0.</summary>
+    Protected Shared Sub WriteServices(port As Integer, Optional disabled As Integer = -1)
+        Dim names As String() = {"FC2ブログ", "DTIブログ", "gooブログ", "seesaaブログ", "JUGEM", "ココログ", "ウェブリブログ"}
+        Dim s As ServStatus() = names.Select(Function(n, i) New ServStatus With {.number = i, .right = If(i = disabled, 0, 1), .servName = n,
+            .endPoint = "http://127.0.0.1:" & port & If(i = 4, "/[domain]", "") & "/xmlrpc"}).ToArray()
+        Using w As New StreamWriter(AppDir & "blogStatus.xml")
+            Call New Xml.Serialization.XmlSerializer(GetType(ServStatus())).Serialize(w, s)
+        End Using
+    End Sub
+
     <TearDown>
     Public Sub CloseForms()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
@@ -82,7 +114,8 @@ Public MustInherit Class TestBase
             Dim action As Action(Of Form) = Handlers(i).Value
             Handlers.RemoveAt(i)
             f.Tag = True
-            action(f)
+            ' Run after this tick: a dialog the action opens needs the timer to tick again.
+            f.BeginInvoke(New Action(Sub() action(f)))
         Next
     End Sub
 

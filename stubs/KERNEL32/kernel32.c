@@ -23,7 +23,6 @@ static void chomp(char *s)
     s[strcspn(s, "\r\n")] = 0;
 }
 
-/* Is line the section name's header, or the key's line? */
 static int is_section(const char *line, const char *name)
 {
     size_t n = strlen(name);
@@ -36,12 +35,38 @@ static const char *key_value(const char *line, const char *key)
     return strncasecmp(line, key, n) == 0 && line[n] == '=' ? line + n + 1 : NULL;
 }
 
-int GetPrivateProfileStringA(const char *app, const char *key, const char *def,
-                             char *buf, int size, const char *file)
+/* The length, at most n, of s's first whole UTF-8 characters. */
+static size_t whole_chars(const char *s, size_t n)
+{
+    while (n > 0 && (s[n] & 0xC0) == 0x80)
+        n--;
+    return n;
+}
+
+/* Mono hands each string argument of the Declare lines back to the caller's variable, reading from its
+ * buffer as many bytes as the string has characters: a multi-byte (UTF-8) value cut inside a character
+ * there stops the call. So, once read, a buffer is made to end on a whole character within that length
+ * (the variables are the callers' own copies). */
+static void hand_back(const char *arg)
+{
+    const unsigned char *p;
+    size_t n = 0, k;
+    if (!arg)
+        return;
+    for (p = (const unsigned char *)arg; *p; p++)
+        if ((*p & 0xC0) != 0x80)
+            n += *p >= 0xF0 ? 2 : 1;
+    k = whole_chars(arg, n);
+    memset((char *)arg + k, ' ', n - k);
+}
+
+/* The value of key in section app, else def, cut to size - 1 bytes and NUL-padded. */
+static int get_ini(const char *app, const char *key, const char *def, char *buf, int size, const char *file)
 {
     char line[MAXLINE], found[MAXLINE];
     const char *value = def ? def : "";
     int in_section = 0;
+    size_t n;
     FILE *f = open_ini(file, "r");
     if (f) {
         while (fgets(line, sizeof line, f)) {
@@ -58,15 +83,19 @@ int GetPrivateProfileStringA(const char *app, const char *key, const char *def,
     }
     if (size <= 0)
         return 0;
-    strncpy(buf, value, size - 1);
-    buf[size - 1] = 0;
-    return (int)strlen(buf);
+    n = strlen(value);
+    if (n > (size_t)size - 1)
+        n = whole_chars(value, size - 1);
+    memcpy(buf, value, n);
+    memset(buf + n, 0, size - n);
+    return (int)n;
 }
 
-int WritePrivateProfileStringA(const char *app, const char *key, const char *str, const char *file)
+/* Sets key in section app to str (str NULL removes the key), making the file and section as needed. */
+static int write_ini(const char *app, const char *key, const char *str, const char *file)
 {
     char **lines = NULL, line[MAXLINE];
-    int count = 0, i, in_section = 0, section_end = -1, done = 0;
+    int count = 0, i, in_section = 0, done = 0;
     FILE *f = open_ini(file, "r");
     if (f) {
         while (fgets(line, sizeof line, f)) {
@@ -76,28 +105,49 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *str
         }
         fclose(f);
     }
-    if (!(f = open_ini(file, "w")))
-        return 0;
+    f = open_ini(file, "w");
     for (i = 0; i < count; i++) {
         if (lines[i][0] == '[')
             in_section = is_section(lines[i], app);
-        if (in_section)
-            section_end = i;
-        if (in_section && !done && key_value(lines[i], key)) {
+        if (f && in_section && !done && key_value(lines[i], key)) {
             if (str)
                 fprintf(f, "%s=%s\n", key, str);
             done = 1;
-        } else
+        } else if (f)
             fprintf(f, "%s\n", lines[i]);
-        if (i == section_end && !done && str && (i + 1 == count || lines[i + 1][0] == '[')) {
+        /* the key is new: it goes at the end of its section */
+        if (f && in_section && !done && str && (i + 1 == count || lines[i + 1][0] == '[')) {
             fprintf(f, "%s=%s\n", key, str);
             done = 1;
         }
         free(lines[i]);
     }
+    free(lines);
+    if (!f)
+        return 0;
     if (!done && str)
         fprintf(f, "[%s]\n%s=%s\n", app, key, str);
-    free(lines);
     fclose(f);
     return 1;
+}
+
+int GetPrivateProfileStringA(const char *app, const char *key, const char *def,
+                             char *buf, int size, const char *file)
+{
+    int n = get_ini(app, key, def, buf, size, file);
+    hand_back(app);
+    hand_back(key);
+    hand_back(def);
+    hand_back(file);
+    return n;
+}
+
+int WritePrivateProfileStringA(const char *app, const char *key, const char *str, const char *file)
+{
+    int ok = write_ini(app, key, str, file);
+    hand_back(app);
+    hand_back(key);
+    hand_back(str);
+    hand_back(file);
+    return ok;
 }
