@@ -1022,7 +1022,7 @@ Public Class frmBlogMain
                         C.Enabled = False
                         C.Visible = flg
                     End If
-                ElseIf C.Name = "btnDelete" Or C.Name = "btnPrevBlog" Or C.Name = "" Or C.Name = "" Or C.Name = "" Then
+                ElseIf C.Name = "btnDelete" Or C.Name = "btnPrevBlog" Or C.Name = "btnSentaku" Or C.Name = "" Or C.Name = "" Then
                     C.Visible = Not flg
                 ElseIf C.Name = "btnClose" Or C.Name = "btnEdit" Or C.Name = "btnNew" Or C.Name = "btnNinshoSettings" Or C.Name = "btnTempSettings" Or C.Name = "" Then
                 Else
@@ -1452,7 +1452,10 @@ Public Class frmBlogMain
                 Dim bmpImg As New Bitmap(fn)
                 fn = DirName & Path.GetFileNameWithoutExtension(fn) & ".jpg"
                 tmp = fn
-                bmpImg.Save(fn, ImageFormat.Jpeg)
+                ' Saved through a FileStream: under Mono only managed file access takes DirName's "\" as "/".
+                Using jpg As New FileStream(fn, FileMode.Create)
+                    bmpImg.Save(jpg, ImageFormat.Jpeg)
+                End Using
                 bmpImg.Dispose()
             End If
 

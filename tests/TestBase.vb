@@ -70,6 +70,19 @@ Public MustInherit Class TestBase
         End Using
     End Sub
 
+    ''' <summary>Writes the property file that this run was started with: key line, value line, ...</summary>
+    Protected Shared Sub WriteProperties(ParamArray keysAndValues As String())
+        File.WriteAllText(Command().Trim(""""c), String.Join(vbCrLf, keysAndValues) & vbCrLf, ShiftJis)
+    End Sub
+
+    ''' <summary>A small image file beside the test program.</summary>
+    Protected Shared Function Picture(name As String) As String
+        Using b As New Drawing.Bitmap(4, 4)
+            b.Save(AppDir.TrimEnd("\"c) & "/" & name, If(name.EndsWith(".bmp"), Drawing.Imaging.ImageFormat.Bmp, Drawing.Imaging.ImageFormat.Png))
+        End Using
+        Return AppDir.TrimEnd("\"c) & "/" & name
+    End Function
+
     <TearDown>
     Public Sub CloseForms()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
@@ -94,10 +107,12 @@ Public MustInherit Class TestBase
 
     ''' <summary>Answers the next file dialog with path, as a user typing it and pressing Open.</summary>
     Protected Sub ChooseFile(path As String)
-        Handlers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(Form), Sub(f)
-                                                                                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.Name = "" OrElse c.Visible).Text = path
-                                                                                    f.AcceptButton.PerformClick()
-                                                                                End Sub))
+        Handlers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic),
+            Sub(f)
+                Dim label As Label = f.Controls.OfType(Of Label).First(Function(l) l.Text.StartsWith("File name"))
+                f.Controls.OfType(Of ComboBox).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = path
+                f.AcceptButton.PerformClick()
+            End Sub))
     End Sub
 
     Private Sub Clock_Tick(sender As Object, e As EventArgs) Handles Clock.Tick

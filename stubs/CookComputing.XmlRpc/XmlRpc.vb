@@ -3,6 +3,7 @@
 ' as an XML-RPC methodCall by HTTP POST to the proxy's Url.
 Imports System.Net
 Imports System.Reflection
+Imports System.Runtime.Serialization
 Imports System.Runtime.Remoting.Messaging
 Imports System.Runtime.Remoting.Proxies
 
@@ -32,16 +33,26 @@ Namespace CookComputing.XmlRpc
     End Interface
 
     ''' <summary>A fault answer from the server.</summary>
+    <Serializable>
     Public Class XmlRpcFaultException
         Inherits Exception
+        ' The transparent proxy hands an exception on by serializing it.
+        Protected Sub New(info As SerializationInfo, context As StreamingContext)
+            MyBase.New(info, context)
+        End Sub
         Friend Sub New(faultCode As Integer, faultString As String)
             MyBase.New("Fault " & faultCode & ": " & faultString)
         End Sub
     End Class
 
     ''' <summary>An HTTP error status from the server.</summary>
+    <Serializable>
     Public Class XmlRpcServerException
         Inherits Exception
+        ' The transparent proxy hands an exception on by serializing it.
+        Protected Sub New(info As SerializationInfo, context As StreamingContext)
+            MyBase.New(info, context)
+        End Sub
         Friend Sub New(message As String)
             MyBase.New(message)
         End Sub
