@@ -84,6 +84,22 @@ Public Class SettingsTests
     End Sub
 
     <Test>
+    Public Sub ImportMergesAChosenSettingsOrTemplateFile()
+        Dim other As String = Path.Combine(Path.GetTempPath(), "braravik-import") & "\"
+        WriteStore(other, {Setting("設定B")}, {"T2", "y"})
+        WriteStore(AppDir & "B_SNS\", {Setting("設定A")}, {"T1", "x"})
+        OpenMain()
+
+        ChooseFile(other.TrimEnd("\"c) & "/BlogSettings.xml")
+        Main.btnSecret.PerformClick()
+        ChooseFile(other.TrimEnd("\"c) & "/snsTemplate.xml")
+        Main.btnSecret.PerformClick()
+
+        Assert.That(XMLData.XMLReader("").Select(Function(d) d.SettingName), Iz.EqualTo({"設定A", "設定B"}))
+        Assert.That(XMLData.TempReader("").Select(Function(t) t.SettingName), Iz.EqualTo({"T1", "T2"}))
+    End Sub
+
+    <Test>
     Public Sub SettingsDialogCreatesChoosesAndDeletesASetting()
         OpenMain()
         WhenShown(Of frmBlogSettings)(Sub(f)

@@ -29,6 +29,20 @@ Public Class StartTests
     End Sub
 
     <Test>
+    Public Sub StartTellsOfAMissingServiceListOrSettingsFolder()
+        Directory.Delete(AppDir & "B_SNS", True)
+        File.Move(AppDir & "blogStatus.xml", AppDir & "blogStatus.xml.bak")
+        Try
+            OpenMain()
+        Finally
+            File.Move(AppDir & "blogStatus.xml.bak", AppDir & "blogStatus.xml")
+        End Try
+
+        Assert.That(Messages.Select(Function(m) m.Split(vbTab(0))(1)), Iz.EqualTo({"設定ファイルがありません！", "設定ディレクトリがありません。一度＠dreamから起動してください。"}))
+        Assert.That(Main.IsDisposed Or Not Main.Visible, Iz.True)
+    End Sub
+
+    <Test>
     Public Sub IniWritesAndReadsBackWithDefaultForMissingKey()
         Dim path As String = AppDir & "B_SNS\test.ini"
         frmBlogMain.PutIni("blog", "SettingName", "設定A", path)
