@@ -44,19 +44,24 @@ Public Class SettingsTests
         Assert.That(frmBlogMain.m_SettingName.SettingName, Iz.EqualTo("共有"))
     End Sub
 
+    ''' <summary>Starts the program with dir as the current directory, a candidate folder of the merge.</summary>
+    Private Sub StartIn(dir As String)
+        Dim old As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = dir
+        Try
+            OpenMain()
+        Finally
+            Environment.CurrentDirectory = old
+        End Try
+    End Sub
+
     <Test>
     Public Sub MergeAtStartRenamesClashingNamesAndKeepsTheCandidate()
         Dim candidate As String = Path.Combine(Path.GetTempPath(), "braravik-merge") & "\"
         WriteStore(AppDir & "B_SNS\", {Setting("設定A")}, {"T1", "x"})
         WriteStore(candidate & "B_SNS\", {Setting("設定A")}, {"T1", "y"})
 
-        Dim old As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = candidate
-        Try
-            OpenMain()
-        Finally
-            Environment.CurrentDirectory = old
-        End Try
+        StartIn(candidate)
 
         Assert.That(XMLData.XMLReader("").Select(Function(d) d.SettingName), Iz.EqualTo({"設定A", "設定Aコピー(1)"}))
         Assert.That(XMLData.TempReader("").Select(Function(t) t.SettingName & t.Tempcontent), Iz.EqualTo({"T1x", "T1コピー(1)y"}))
@@ -70,13 +75,7 @@ Public Class SettingsTests
         Dim candidate As String = Path.Combine(Path.GetTempPath(), "braravik-merge") & "\"
         WriteStore(candidate & "B_SNS\", {Setting("設定A")}, {"T1", "y"})
 
-        Dim old As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = candidate
-        Try
-            OpenMain()
-        Finally
-            Environment.CurrentDirectory = old
-        End Try
+        StartIn(candidate)
 
         Assert.That(XMLData.XMLReader("").Single().SettingName, Iz.EqualTo("設定A"))
         Assert.That(XMLData.TempReader("").Single().SettingName, Iz.EqualTo("T1"))
