@@ -12,7 +12,7 @@ Namespace CookComputing.XmlRpc
     <AttributeUsage(AttributeTargets.Interface)>
     Public Class XmlRpcUrlAttribute
         Inherits Attribute
-        Public ReadOnly Url As String
+        Friend ReadOnly Url As String
         Public Sub New(url As String)
             Me.Url = url
         End Sub
@@ -22,7 +22,7 @@ Namespace CookComputing.XmlRpc
     <AttributeUsage(AttributeTargets.Method)>
     Public Class XmlRpcMethodAttribute
         Inherits Attribute
-        Public ReadOnly Method As String
+        Friend ReadOnly Method As String
         Public Sub New(method As String)
             Me.Method = method
         End Sub
