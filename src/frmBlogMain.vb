@@ -33,7 +33,7 @@ Public Class frmBlogMain
     ' iniファイルの読込み
     Public Declare Function WritePrivateProfileString Lib "KERNEL32.DLL" Alias _
                             "WritePrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, _
-                                                          ByVal lpString As String, ByVal lpFileName As String) As Integer
+                                                          <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpString As String, ByVal lpFileName As String) As Integer
     Public Declare Function GetPrivateProfileString Lib "KERNEL32.DLL" Alias _
                             "GetPrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, _
                                                         ByVal lpDefault As String, ByVal lpReturnedString As String, _

@@ -32,14 +32,19 @@ Public Class StartTests
     Public Sub StartTellsOfAMissingServiceListOrSettingsFolder()
         Directory.Delete(AppDir & "B_SNS", True)
         File.Move(AppDir & "blogStatus.xml", AppDir & "blogStatus.xml.bak")
+        Dim errors As New List(Of Exception)
+        Dim record As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
+        AddHandler Application.ThreadException, record
         Try
             OpenMain()
         Finally
+            RemoveHandler Application.ThreadException, record
             File.Move(AppDir & "blogStatus.xml.bak", AppDir & "blogStatus.xml")
         End Try
 
         Assert.That(Messages.Select(Function(m) m.Split(vbTab(0))(1)), Iz.EqualTo({"設定ファイルがありません！", "設定ディレクトリがありません。一度＠dreamから起動してください。"}))
         Assert.That(Main.IsDisposed Or Not Main.Visible, Iz.True)
+        Assert.That(errors, Iz.Empty, "closing after the messages raised no exception")
     End Sub
 
     <Test>
@@ -48,6 +53,8 @@ Public Class StartTests
         frmBlogMain.PutIni("blog", "SettingName", "設定A", path)
         frmBlogMain.PutIni("blog", "FormTop", "30", path)
         frmBlogMain.PutIni("blog", "SettingName", "設定B", path)
+        frmBlogMain.PutIni("blog", "FormLeft", "10", path)
+        frmBlogMain.PutIni("blog", "FormLeft", Nothing, path)
 
         Assert.That(frmBlogMain.GetIni("blog", "SettingName", "", path), Iz.EqualTo("設定B"))
         Assert.That(frmBlogMain.GetIni("blog", "FormTop", "", path), Iz.EqualTo("30"))

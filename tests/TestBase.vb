@@ -31,6 +31,7 @@ Public MustInherit Class TestBase
         frmBlogMain.DirName = Application.StartupPath
         frmBlogMain.BlogItems.Clear()
         frmBlogMain.picFilePath = Nothing
+        frmBlogMain.m_SettingName = New XMLDatablg
         Messages.Clear()
         Handlers.Clear()
         Answer = DialogResult.Yes
