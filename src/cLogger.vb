@@ -14,7 +14,7 @@ Public Class cLogger
             Dim log As New cLogger
 
             If mtype = MessageType.Err Or mtype = MessageType.Warn Or mtype = MessageType.Fatal Then
-                log.FileLogWrite(msg & vbCrLf & ex.Message & vbCrLf & ex.StackTrace, mtype.ToString)
+                log.FileLogWrite(If(ex Is Nothing, msg, msg & vbCrLf & ex.Message & vbCrLf & ex.StackTrace), mtype.ToString)
             ElseIf mtype = MessageType.Log Then
                 log.FileLogWrite(msg, mtype.ToString)
             End If

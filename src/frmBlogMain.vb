@@ -235,9 +235,9 @@ Public Class frmBlogMain
         If Directory.Exists(CPath & "B_SNS") = False Then Exit Sub
 
         'XMLファイル確認
-        If File.Exists(CPath & "B_SNS\BlogSettings.xml") Then MergeSettings(CPath & "B_SNS\BlogSettings.xml", AppPath & "B_SNS\BlogSettings.xml", False)
-        If File.Exists(CPath & "B_SNS\snsTemplate.xml") Then MergeTemplates(CPath & "B_SNS\snsTemplate.xml", AppPath & "B_SNS\snsTemplate.xml", False)
-        ' The merges delete a source only when they move it. So the whole candidate B_SNS folder,
+        If File.Exists(CPath & "B_SNS\BlogSettings.xml") Then MergeSettings(CPath & "B_SNS\BlogSettings.xml", AppPath & "B_SNS\BlogSettings.xml", True)
+        If File.Exists(CPath & "B_SNS\snsTemplate.xml") Then MergeTemplates(CPath & "B_SNS\snsTemplate.xml", AppPath & "B_SNS\snsTemplate.xml", True)
+        ' The merges delete a source once it is moved or merged. So the whole candidate B_SNS folder,
         ' with anything else in it, is removed only once both files are gone.
         If File.Exists(CPath & "B_SNS\BlogSettings.xml") = False And File.Exists(CPath & "B_SNS\snsTemplate.xml") = False Then Directory.Delete(CPath & "B_SNS", True)
 
@@ -267,7 +267,7 @@ Public Class frmBlogMain
             'マージされる側のデータファイルがない場合、コピーするだけ
             If File.Exists(aPath) = False Then
                 File.Copy(cPath, aPath)
-                File.Delete(cPath)
+                If DeleteFlg = True Then File.Delete(cPath)
 
                 cLogger.LogWrite("[MachineName:" & Environment.MachineName & " UserName:" & Environment.UserName & " DirPath:" & cPath & "] ファイルコピー(認証設定)", cLogger.MessageType.Log, Nothing)
                 Exit Sub
@@ -335,17 +335,17 @@ Public Class frmBlogMain
         Dim name As String = String.Empty
 
         Try
-            ' A template source that TempReader returns as Nothing is deleted, whereas
-            ' MergeSettings keeps such a file.
+            ' A template source that TempReader returns as Nothing is deleted when DeleteFlg is set,
+            ' whereas MergeSettings keeps such a file.
             If CopyList Is Nothing Then
-                File.Delete(cPath)
+                If DeleteFlg = True Then File.Delete(cPath)
                 Exit Sub
             End If
 
             'マージされる側のデータファイルがない場合、コピーするだけ
             If File.Exists(aPath) = False Then
                 File.Copy(cPath, aPath)
-                File.Delete(cPath)
+                If DeleteFlg = True Then File.Delete(cPath)
 
                 cLogger.LogWrite("[MachineName:" & Environment.MachineName & " UserName:" & Environment.UserName & " DirPath:" & cPath & "] ファイルコピー(Template設定)", cLogger.MessageType.Log, Nothing)
                 Exit Sub
@@ -841,9 +841,10 @@ Public Class frmBlogMain
 
     Private Sub btnTempSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTempSettings.Click
 
-        ' Kept because templateSetting resets the combo, and its change event overwrites the body;
-        ' the text is restored at the end.
+        ' Kept because templateSetting resets the combo, and its change event overwrites the body
+        ' and the image list; both are restored at the end.
         Dim honbun As String = txtHonbun.Text
+        Dim pics() As Object = picFilePath
         Dim frmSt As frmTemplate
         frmSt = New frmTemplate
 
@@ -869,6 +870,7 @@ Public Class frmBlogMain
             End If
             Call templateSetting()
             txtHonbun.Text = honbun
+            picFilePath = pics
 
         Catch ex As Exception
             MsgBox("テンプレート設定画面を開けませんでした", MsgBoxStyle.Exclamation, "エラー")
@@ -1480,6 +1482,7 @@ Public Class frmBlogMain
             MsgBox("エラーが発生しました。" & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "エラー")
             okflg = False
             Call cLogger.LogWrite("エラー", cLogger.MessageType.Fatal, ex)
+            If Not String.IsNullOrEmpty(tmp) Then File.Delete(tmp)
             ' On failure the caller gets an empty string and okflg False.
             Return ""
         End Try
@@ -1782,10 +1785,11 @@ Public Class frmBlogMain
 
         Dim strBuf As String
 
-        ' The buffer holds 255 characters. The API writes the value plus a null, and only the text
-        ' before the first null is kept, so values longer than 254 characters come back cut.
+        ' The buffer holds 4096 characters, room for the longest blog choice list. The API writes the
+        ' value plus a null, and only the text before the first null is kept, so values longer than
+        ' 4095 characters come back cut.
         ' Example: "604" is followed by a null, InStr gives 4, and Left keeps 3 characters.
-        strBuf = Space(255)
+        strBuf = Space(4096)
         GetPrivateProfileString(ApName, KeyName, Defaults, strBuf, Len(strBuf), Filename)
         GetIni = Strings.Left(strBuf, InStr(strBuf, vbNullChar) - 1)
 
@@ -1826,7 +1830,7 @@ Public Class frmBlogMain
             ' URL, provided the path is still in the body.
             txtHonbun.Text = txtHonbun.Text.Substring(0, i) & "<img src=""" & ofp.FileName & """>" & txtHonbun.Text.Substring((i + txtHonbun.SelectedText.Length), (txtHonbun.Text.Length - i - txtHonbun.SelectedText.Length))
             txtHonbun.Focus()
-            txtHonbun.Select(i + ofp.FileName.Length, 0)
+            txtHonbun.Select(i + Len("<img src=""" & ofp.FileName & """>"), 0)
 
             Call FilePathAdd(ofp.FileName)
 

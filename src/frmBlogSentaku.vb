@@ -190,7 +190,7 @@ Public Class frmBlogSentaku
     Public Function GetIni(ByVal ApName As String, ByVal KeyName As String, ByVal Defaults As String, ByVal Filename As String) As String
         Dim strTemp As String
         'バッファ移動
-        strTemp = Space(255)
+        strTemp = Space(4096)
         'iniファイル読込
         GetPrivateProfileString(ApName, KeyName, Defaults, strTemp, Len(strTemp), Filename)
         'バッファのString部分を取得(NULL以降取り除く)

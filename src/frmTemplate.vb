@@ -161,9 +161,9 @@ Public Class frmTemplate
         Dim existNameCount As Long = 0
         If data IsNot Nothing Then
             For i = 0 To data.Count - 1
-                ' Names are gathered for the literal service "blog", not _ServiceName. This list
-                ' feeds the duplicate-name warning in the edit box.
-                If data(i).ServiceName = "blog" Then
+                ' Names are gathered for this form's service. This list feeds the duplicate-name
+                ' warning in the edit box.
+                If data(i).ServiceName = _ServiceName Then
                     ReDim Preserve existSettingName(existNameCount)
                     existSettingName(existNameCount) = data(i).SettingName
                     existNameCount += 1
@@ -310,7 +310,7 @@ Public Class frmTemplate
 
         If datas IsNot Nothing Then
             For i = 0 To datas.Count - 1
-                If datas(i).ServiceName = "blog" Then
+                If datas(i).ServiceName = _ServiceName Then
                     ReDim Preserve existSettingName(existNameCount)
                     existSettingName(existNameCount) = datas(i).SettingName
                     existNameCount += 1
@@ -380,7 +380,7 @@ Public Class frmTemplate
 
         If datas IsNot Nothing Then
             For i = 0 To datas.Count - 1
-                If datas(i).ServiceName = "blog" Then
+                If datas(i).ServiceName = _ServiceName Then
                     ReDim Preserve existSettingName(existNameCount)
                     existSettingName(existNameCount) = datas(i).SettingName
                     existNameCount += 1
@@ -597,15 +597,15 @@ Public Class frmTemplate
                 Dim total(), firstAdd, strArray As String
 
                 total = Split(tmp(0), vbCrLf)
-                firstAdd = total(0) & vbLf
-                ' The selection is split on LF only, and each piece is ended with LF again. Empty
+                firstAdd = total(0) & vbCrLf
+                ' The selection is split on CRLF, and each piece is ended with CRLF again. Empty
                 ' pieces are dropped, so blank selected lines add no item line.
-                For Each strArray In Split(txtHonbun.SelectedText, vbLf)
+                For Each strArray In Split(txtHonbun.SelectedText, vbCrLf)
                     If Not String.IsNullOrEmpty(strArray) Then
-                        firstAdd = firstAdd & total(1).Replace("test", strArray) & vbLf
+                        firstAdd = firstAdd & total(1).Replace("test", strArray) & vbCrLf
                     End If
                 Next strArray
-                firstAdd = firstAdd & total(2) & vbLf
+                firstAdd = firstAdd & total(2) & vbCrLf
 
                 '挿入開始位置までの文字列全体と挿入したい値と挿入開始位置以降の文字列全体を連結
                 txtHonbun.Text = txtHonbun.Text.Substring(0, PointIndex) & firstAdd & txtHonbun.Text.Substring(PointIndex + txtHonbun.SelectedText.Length, txtHonbun.Text.Length - PointIndex - txtHonbun.SelectedText.Length)
@@ -758,13 +758,13 @@ Public Class frmTemplate
                 XMLData.TempWriter(datas)
             End If
         Catch ex As Exception
-
+            MsgBox("エラーが発生しました。" & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "エラー")
+            cLogger.LogWrite("エラー", cLogger.MessageType.Fatal, ex)
         Finally
             If datas IsNot Nothing Then
                 datas = Nothing
             End If
-            ' Any error in the swap is swallowed, but the list is still rebuilt and the previous
-            ' name reselected.
+            ' After an error in the swap too, the list is rebuilt and the previous name reselected.
             startUp()
             For i As Integer = 0 To lstTemplateName.Items.Count - 1
                 If selItem = lstTemplateName.Items(i) Then
@@ -816,7 +816,8 @@ Public Class frmTemplate
             End If
 
         Catch ex As Exception
-
+            MsgBox("エラーが発生しました。" & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "エラー")
+            cLogger.LogWrite("エラー", cLogger.MessageType.Fatal, ex)
         Finally
             If datas IsNot Nothing Then
                 datas = Nothing

@@ -101,12 +101,45 @@ Public Class PropertyFileTests
                                       t.Width = 900
                                       t.Close()
                                   End Sub)
+        Dim pic As String = Picture("room.png")
+        ChooseFile(pic)
+        Main.btnPic.PerformClick()
         Main.btnTempSettings.PerformClick()
 
         Assert.That(XMLData.TempReader("").Select(Function(t) t.SettingName & t.Tempcontent), Iz.EqualTo({"T3c", "T1新[[ %物件名% ]]"}))
         Assert.That(html, Does.Contain("新青葉荘"))
         Assert.That(body, Iz.EqualTo("新[[ %物件名% ]]<a href=""[[ %URL% ]]"">[[ %URL% ]]</a>"))
         Assert.That(frmBlogMain.GetIni("blog", "TempWidth", "", Ini), Iz.EqualTo("900"))
+        Assert.That(frmBlogMain.picFilePath, Iz.EqualTo({pic}))
+    End Sub
+
+    <Test>
+    Public Sub TemplateSettingsOfAnotherServiceRefuseItsNamesInUse()
+        frmBlogMain.DirName = AppDir & "B_SNS\"
+        XMLData.TempWriter({New XMLTemplate With {.ServiceName = "blog", .SettingName = "T1"}, New XMLTemplate With {.ServiceName = "sns", .SettingName = "S1"}})
+        Dim refused As New List(Of Boolean)
+        Dim answer As Action(Of frmEditBox) = Sub(e)
+                                                  e.txtInput.Text = "S1"
+                                                  e.btnOK.PerformClick()
+                                                  refused.Add(e.Visible And e.lblWarning.Visible)
+                                                  e.txtInput.Text = "S" & refused.Count + 1
+                                                  e.btnOK.PerformClick()
+                                              End Sub
+        WhenShown(Of frmTemplate)(Sub(t)
+                                      WhenShown(answer)
+                                      t.btnNew.PerformClick()
+                                      WhenShown(answer)
+                                      t.btnSetCopy.PerformClick()
+                                      WhenShown(answer)
+                                      t.btnSetChenge.PerformClick()
+                                      t.Close()
+                                  End Sub)
+        Using t As New frmTemplate With {.ServiceName = "sns"}
+            t.ShowDialog()
+        End Using
+
+        Assert.That(refused, Iz.EqualTo({True, True, True}))
+        Assert.That(XMLData.TempReader("").Select(Function(t) t.ServiceName & t.SettingName), Iz.EqualTo({"blogT1", "snsS1", "snsS2", "snsS4"}))
     End Sub
 
 End Class

@@ -56,7 +56,7 @@ Public Class SettingsTests
     End Sub
 
     <Test>
-    Public Sub MergeAtStartRenamesClashingNamesAndKeepsTheCandidate()
+    Public Sub MergeAtStartRenamesClashingNamesAndRemovesTheCandidate()
         Dim candidate As String = Path.Combine(Path.GetTempPath(), "braravik-merge") & "\"
         WriteStore(AppDir & "B_SNS\", {Setting("設定A")}, {"T1", "x"})
         WriteStore(candidate & "B_SNS\", {Setting("設定A")}, {"T1", "y"})
@@ -65,7 +65,7 @@ Public Class SettingsTests
 
         Assert.That(XMLData.XMLReader("").Select(Function(d) d.SettingName), Iz.EqualTo({"設定A", "設定Aコピー(1)"}))
         Assert.That(XMLData.TempReader("").Select(Function(t) t.SettingName & t.Tempcontent), Iz.EqualTo({"T1x", "T1コピー(1)y"}))
-        Assert.That(File.Exists(candidate & "B_SNS\BlogSettings.xml"), Iz.True)
+        Assert.That(Directory.Exists(candidate & "B_SNS"), Iz.False)
         Dim log As String = Directory.GetFiles(AppDir & "B_SNS", "*_blog.log").Single()
         Assert.That(File.ReadAllText(log, ShiftJis), Does.Contain("設定A → 設定Aコピー(1)"))
     End Sub
@@ -86,7 +86,7 @@ Public Class SettingsTests
     Public Sub ImportMergesAChosenSettingsOrTemplateFile()
         Dim other As String = Path.Combine(Path.GetTempPath(), "braravik-import") & "\"
         WriteStore(other, {Setting("設定B")}, {"T2", "y"})
-        WriteStore(AppDir & "B_SNS\", {Setting("設定A")}, {"T1", "x"})
+        WriteStore(AppDir & "B_SNS\", {Setting("設定A")})
         OpenMain()
 
         ChooseFile(other.TrimEnd("\"c) & "/BlogSettings.xml")
@@ -95,7 +95,8 @@ Public Class SettingsTests
         Main.btnSecret.PerformClick()
 
         Assert.That(XMLData.XMLReader("").Select(Function(d) d.SettingName), Iz.EqualTo({"設定A", "設定B"}))
-        Assert.That(XMLData.TempReader("").Select(Function(t) t.SettingName), Iz.EqualTo({"T1", "T2"}))
+        Assert.That(XMLData.TempReader("").Single().SettingName, Iz.EqualTo("T2"))
+        Assert.That(File.Exists(other & "BlogSettings.xml") And File.Exists(other & "snsTemplate.xml"), Iz.True)
     End Sub
 
     <Test>
