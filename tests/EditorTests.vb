@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 6, 10, 12 and 18: body editing, preview, JUGEM time and closing.
+''' Body editing, preview, JUGEM time and closing.
 ''' </summary>
 Public Class EditorTests
     Inherits TestBase

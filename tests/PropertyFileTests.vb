@@ -1,6 +1,6 @@
 ''' <summary>
-''' Jobs 7, 9 and 16, which need the start with a property file: property items, templates on the main
-''' window, and the template settings.
+''' What needs the start with a property file: property items, templates on the main window, and the
+''' template settings.
 ''' </summary>
 <Category("PropertyFile")>
 Public Class PropertyFileTests

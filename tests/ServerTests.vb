@@ -2,8 +2,8 @@ Imports System.Text.RegularExpressions
 Imports CookComputing.XmlRpc
 
 ''' <summary>
-''' Jobs 4 (authentication check), 8, 11, 13, 14 and 15 against the blog service stand-in, started here on
-''' a free loopback port.
+''' The authentication check, images, sending, the post list, deleting and 選択・編集 against the blog
+''' service stand-in, started here on a free loopback port.
 ''' </summary>
 Public Class ServerTests
     Inherits TestBase

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Jobs 2 to 5 and the store beneath them: settings and templates in XML, merges at start, the
-''' authentication settings, the accounts and the choice of blogs.
+''' The store of settings and templates in XML, merges at start, the authentication settings, the accounts and
+''' the choice of blogs.
 ''' </summary>
 Public Class SettingsTests
     Inherits TestBase

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 1: the start, with and without a property file; the INI functions.
+''' The start, with and without a property file; the INI functions.
 ''' </summary>
 Public Class StartTests
     Inherits TestBase
