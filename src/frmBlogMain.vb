@@ -395,7 +395,7 @@ Public Class frmBlogMain
     ''' <summary>
     ''' フォームの初期表示処理を行う
     ''' </summary>
-    Private Sub BlogTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmBlogMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
         DirName = FilePathSet(DirName)
@@ -892,7 +892,7 @@ Public Class frmBlogMain
     End Sub
 
     'DataGridの全行選択描写
-    Private Sub DataGridView1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DGVBlogData.Paint
+    Private Sub DGVBlogData_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DGVBlogData.Paint
 
         DGVBlogData.SelectionMode = DataGridViewSelectionMode.FullRowSelect
 
