@@ -58,7 +58,7 @@ Public Class frmBlogMain
     ''' The URL is empty here because each call sets proxy.Url from the endpoint held in BlogItems.
     ''' </summary>
     <XmlRpcUrl("")> _
-        Public Interface ProxtGetPost
+        Public Interface ProxyGetPost
         Inherits IXmlRpcProxy
         ''' <summary>
         ''' The method name string is what goes on the wire; the .NET member name can differ.
@@ -68,35 +68,35 @@ Public Class frmBlogMain
     End Interface
 
     <XmlRpcUrl("")> _
-        Public Interface ProxtBlogPost
+        Public Interface ProxyBlogPost
         Inherits IXmlRpcProxy
         <XmlRpcMethod("metaWeblog.newPost")> _
         Function newPost(ByVal blogid As String, ByVal username As String, ByVal password As String, ByVal content As content, ByVal publish As Boolean) As Object
     End Interface
 
     <XmlRpcUrl("")> _
-        Public Interface ProxtBlogGet
+        Public Interface ProxyBlogGet
         Inherits IXmlRpcProxy
         <XmlRpcMethod("metaWeblog.getRecentPosts")> _
         Function getRecentPosts(ByVal blogid As String, ByVal username As String, ByVal password As String, ByVal number As Integer) As Object
     End Interface
 
     <XmlRpcUrl("")> _
-        Public Interface ProxtDeletePost
+        Public Interface ProxyDeletePost
         Inherits IXmlRpcProxy
         <XmlRpcMethod("blogger.deletePost")> _
         Function deletePost(ByVal appkey As String, ByVal postid As String, ByVal username As String, ByVal password As String, ByVal publish As Boolean) As Object
     End Interface
 
     <XmlRpcUrl("")> _
-        Public Interface ProxtEditPost
+        Public Interface ProxyEditPost
         Inherits IXmlRpcProxy
         <XmlRpcMethod("metaWeblog.editPost")> _
         Function editPost(ByVal postid As String, ByVal username As String, ByVal password As String, ByVal content As content, ByVal publish As Boolean) As Object
     End Interface
 
     <XmlRpcUrl("")> _
-        Public Interface ProxtGetCategories
+        Public Interface ProxyGetCategories
         Inherits IXmlRpcProxy
         <XmlRpcMethod("metaWeblog.getCategories")> _
         Function getCategories(ByVal blogid As String, ByVal username As String, ByVal password As String) As Object
@@ -104,7 +104,7 @@ Public Class frmBlogMain
 
 #End Region
 
-    Private Sub proctSet()
+    Private Sub proxySet()
 
         sSts = XMLData.ReadServSt()
 
@@ -462,7 +462,7 @@ Public Class frmBlogMain
 
         ' BlogItems must be filled before any list, send or delete call. Those calls skip, or
         ' return Nothing, for services absent from it.
-        Call proctSet()
+        Call proxySet()
 
 
         'Htmlタグの設定を行う
@@ -662,14 +662,14 @@ Public Class frmBlogMain
 
     Public Function blogListData(ByVal blogName As String, ByVal blogID As String, ByVal userName As String, ByVal password As String, ByVal num As Integer)
 
-        Dim proxy As ProxtBlogGet
+        Dim proxy As ProxyBlogGet
 
-        proxy = XmlRpcProxyGen.Create(GetType(ProxtBlogGet))
+        proxy = XmlRpcProxyGen.Create(GetType(ProxyBlogGet))
 
         'プロキシ取得
         If BlogItems(blogName.Substring(0, (blogName.Length - 3))) Is Nothing Then Return Nothing
 
-        proxy.Url = CType(cProxt.proxtReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
+        proxy.Url = CType(cProxy.proxyReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
 
 
         Dim res As Object         'レスポンス定義
@@ -759,13 +759,13 @@ Public Class frmBlogMain
     '認証のチェック
     Public Function blogNinshoCheck(ByVal blogName As String, ByVal blogID As String, ByVal userName As String, ByVal password As String, ByVal num As Integer)
 
-        Dim proxy As ProxtBlogGet
+        Dim proxy As ProxyBlogGet
 
-        proxy = XmlRpcProxyGen.Create(GetType(ProxtBlogGet))
+        proxy = XmlRpcProxyGen.Create(GetType(ProxyBlogGet))
 
         'プロキシ取得
 
-        proxy.Url = CType(cProxt.proxtReturn(BlogItems(blogName), blogID, ""), String)
+        proxy.Url = CType(cProxy.proxyReturn(BlogItems(blogName), blogID, ""), String)
 
         Dim res As Object
 
@@ -971,12 +971,12 @@ Public Class frmBlogMain
     '1行削除APIを利用してデータを削除
     Private Sub blogListDel(ByVal blogName As String, ByVal blogID As String, ByVal userName As String, ByVal password As String, ByVal num As String)
 
-        Dim proxy As ProxtDeletePost
+        Dim proxy As ProxyDeletePost
 
-        proxy = XmlRpcProxyGen.Create(GetType(ProxtDeletePost))
+        proxy = XmlRpcProxyGen.Create(GetType(ProxyDeletePost))
 
         'プロキシ取得
-        proxy.Url = CType(cProxt.proxtReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
+        proxy.Url = CType(cProxy.proxyReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
 
         Try
 
@@ -1359,12 +1359,12 @@ Public Class frmBlogMain
 
     Private Sub blogSend(ByVal blogName As String, ByVal blogID As String, ByVal userName As String, ByVal password As String, ByRef honbun As String, ByRef okFlg As Boolean)
 
-        Dim proxy As ProxtBlogPost
+        Dim proxy As ProxyBlogPost
 
-        proxy = XmlRpcProxyGen.Create(GetType(ProxtBlogPost))
+        proxy = XmlRpcProxyGen.Create(GetType(ProxyBlogPost))
 
         'プロキシ取得
-        proxy.Url = CType(cProxt.proxtReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
+        proxy.Url = CType(cProxy.proxyReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
 
         Dim body As New content
         ' Example: at local 10:00, a JUGEM post with JugemAdjust -2 gets 10 + 9 - 2 = 17:00, a
@@ -1427,7 +1427,7 @@ Public Class frmBlogMain
         tmp = String.Empty
 
         Try
-            pro.Url = CType(cProxt.proxtReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
+            pro.Url = CType(cProxy.proxyReturn(BlogItems(blogName.Substring(0, (blogName.Length - 3))), blogID, ""), String)
 
             Dim buf As Byte()
             Dim f As FileStream

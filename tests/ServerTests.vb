@@ -39,11 +39,11 @@ Public Class ServerTests
     End Function
 
     Private Function Posts(blogId As String) As XmlRpcStruct()
-        Return CType(Proxy(Of frmBlogMain.ProxtBlogGet).getRecentPosts(blogId, "me", "pw", 100), Object()).Cast(Of XmlRpcStruct).ToArray()
+        Return CType(Proxy(Of frmBlogMain.ProxyBlogGet).getRecentPosts(blogId, "me", "pw", 100), Object()).Cast(Of XmlRpcStruct).ToArray()
     End Function
 
     Private Sub Post(blogId As String, title As String, description As String, dateCreated As Date)
-        Proxy(Of frmBlogMain.ProxtBlogPost).newPost(blogId, "me", "pw", New frmBlogMain.content With {.title = title, .description = description, .dateCreated = dateCreated}, True)
+        Proxy(Of frmBlogMain.ProxyBlogPost).newPost(blogId, "me", "pw", New frmBlogMain.content With {.title = title, .description = description, .dateCreated = dateCreated}, True)
     End Sub
 
     <Test>
