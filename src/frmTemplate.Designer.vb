@@ -35,7 +35,7 @@ Partial Class frmTemplate
         Me.lstHtmlTag = New System.Windows.Forms.ListBox()
         Me.btnAdd = New System.Windows.Forms.Button()
         Me.btnPreview = New System.Windows.Forms.Button()
-        Me.btnSetChenge = New System.Windows.Forms.Button()
+        Me.btnSetChange = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.btnDown = New System.Windows.Forms.Button()
@@ -192,16 +192,16 @@ Partial Class frmTemplate
         Me.btnPreview.Text = "プレビュー表示画面"
         Me.btnPreview.UseVisualStyleBackColor = True
         '
-        'btnSetChenge
+        'btnSetChange
         '
-        Me.btnSetChenge.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.btnSetChenge.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.btnSetChenge.Location = New System.Drawing.Point(12, 400)
-        Me.btnSetChenge.Name = "btnSetChenge"
-        Me.btnSetChenge.Size = New System.Drawing.Size(120, 44)
-        Me.btnSetChenge.TabIndex = 4
-        Me.btnSetChenge.Text = "設定名変更"
-        Me.btnSetChenge.UseVisualStyleBackColor = True
+        Me.btnSetChange.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnSetChange.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.btnSetChange.Location = New System.Drawing.Point(12, 400)
+        Me.btnSetChange.Name = "btnSetChange"
+        Me.btnSetChange.Size = New System.Drawing.Size(120, 44)
+        Me.btnSetChange.TabIndex = 4
+        Me.btnSetChange.Text = "設定名変更"
+        Me.btnSetChange.UseVisualStyleBackColor = True
         '
         'Label1
         '
@@ -226,7 +226,7 @@ Partial Class frmTemplate
         Me.SplitContainer1.Panel1.Controls.Add(Me.btnUp)
         Me.SplitContainer1.Panel1.Controls.Add(Me.Label1)
         Me.SplitContainer1.Panel1.Controls.Add(Me.lstTemplateName)
-        Me.SplitContainer1.Panel1.Controls.Add(Me.btnSetChenge)
+        Me.SplitContainer1.Panel1.Controls.Add(Me.btnSetChange)
         Me.SplitContainer1.Panel1.Controls.Add(Me.btnDel)
         Me.SplitContainer1.Panel1.Controls.Add(Me.btnSetCopy)
         Me.SplitContainer1.Panel1.Controls.Add(Me.btnNew)
@@ -293,7 +293,7 @@ Partial Class frmTemplate
     Friend WithEvents btnPreview As System.Windows.Forms.Button
     Friend WithEvents btnAdd As System.Windows.Forms.Button
     Friend WithEvents lstHtmlTag As System.Windows.Forms.ListBox
-    Friend WithEvents btnSetChenge As System.Windows.Forms.Button
+    Friend WithEvents btnSetChange As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents btnDown As System.Windows.Forms.Button

@@ -214,7 +214,7 @@ Public Class frmTemplate
         If lstTemplateName.Items.Count = 0 Then
             btnDel.Enabled = False
             btnSetCopy.Enabled = False
-            btnSetChenge.Enabled = False
+            btnSetChange.Enabled = False
             btnAdd.Enabled = False
             btnSave.Enabled = False
             btnClear.Enabled = False
@@ -227,7 +227,7 @@ Public Class frmTemplate
         ElseIf lstTemplateName.SelectedIndex < 0 Then
             btnDel.Enabled = False
             btnSetCopy.Enabled = False
-            btnSetChenge.Enabled = False
+            btnSetChange.Enabled = False
             btnAdd.Enabled = False
             btnSave.Enabled = False
             btnClear.Enabled = False
@@ -240,7 +240,7 @@ Public Class frmTemplate
         Else
             btnDel.Enabled = True
             btnSetCopy.Enabled = True
-            btnSetChenge.Enabled = True
+            btnSetChange.Enabled = True
             btnAdd.Enabled = True
             btnSave.Enabled = True
             btnClear.Enabled = True
@@ -368,7 +368,7 @@ Public Class frmTemplate
 #End Region
 
 #Region "設定名変更"
-    Private Sub btnSetChenge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetChenge.Click
+    Private Sub btnSetChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetChange.Click
 
         Dim newSetName As String = lstTemplateName.SelectedItem
 

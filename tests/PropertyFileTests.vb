@@ -65,7 +65,7 @@ Public Class PropertyFileTests
                                                                    e.txtInput.Text = "T4"
                                                                    e.btnOK.PerformClick()
                                                                End Sub)
-                                      t.btnSetChenge.PerformClick()
+                                      t.btnSetChange.PerformClick()
                                       t.Close()
                                   End Sub)
         Main.btnTempSettings.PerformClick()
@@ -131,7 +131,7 @@ Public Class PropertyFileTests
                                       WhenShown(answer)
                                       t.btnSetCopy.PerformClick()
                                       WhenShown(answer)
-                                      t.btnSetChenge.PerformClick()
+                                      t.btnSetChange.PerformClick()
                                       t.Close()
                                   End Sub)
         Using t As New frmTemplate With {.ServiceName = "sns"}
