@@ -1024,9 +1024,9 @@ Public Class frmBlogMain
                         C.Enabled = False
                         C.Visible = flg
                     End If
-                ElseIf C.Name = "btnDelete" Or C.Name = "btnPrevBlog" Or C.Name = "btnSentaku" Or C.Name = "" Or C.Name = "" Then
+                ElseIf C.Name = "btnDelete" Or C.Name = "btnPrevBlog" Or C.Name = "btnSentaku" Then
                     C.Visible = Not flg
-                ElseIf C.Name = "btnClose" Or C.Name = "btnEdit" Or C.Name = "btnNew" Or C.Name = "btnNinshoSettings" Or C.Name = "btnTempSettings" Or C.Name = "" Then
+                ElseIf C.Name = "btnClose" Or C.Name = "btnEdit" Or C.Name = "btnNew" Or C.Name = "btnNinshoSettings" Or C.Name = "btnTempSettings" Then
                 Else
                     C.Visible = False
                 End If
@@ -1038,7 +1038,7 @@ Public Class frmBlogMain
 
             ElseIf C.GetType Is GetType(Label) Then
 
-                If C.Name = "lblDai" Or C.Name = "lblHonbun" Or C.Name = "lblHtmlTag" Or C.Name = "" Or C.Name = "" Then
+                If C.Name = "lblDai" Or C.Name = "lblHonbun" Or C.Name = "lblHtmlTag" Then
                     C.Visible = flg
                 ElseIf C.Name = "lblBukken" Then
                     If btnTempSettings.Enabled Then
