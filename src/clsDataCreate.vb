@@ -16,7 +16,6 @@ Public Class clsDataCreate
             sr.Close()
 
             '一応削除します・・
-            Dim chkFlg As Boolean = System.IO.File.Exists(FilePath)
             System.IO.File.Delete(FilePath)
 
             Dim ret_split As String() = DelimiterDel(buff)

@@ -225,9 +225,6 @@ Public Class frmBlogMain
         Dim AppPath As String = FilePathSet(Application.StartupPath)
         Dim CPath As String = FilePathSet(_path)
 
-        Dim sel As Boolean = False
-        Dim temp As Boolean = False
-
         '同一パスの場合はスルー
         If AppPath = CPath Then Exit Sub
 
@@ -619,11 +616,11 @@ Public Class frmBlogMain
                     Continue For
                 End If
                 Dim res() As blogList = _
-                    CType(blogListData(selArr(i), _
+                    blogListData(selArr(i), _
                                 m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Id(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
                                 m_SettingName.BlgPerData(blgIndexRe(selArr(i))).UserName(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
                                 m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Password(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
-                                20), Object)
+                                20)
                 If Not (res Is Nothing) Then
 
                     For k = 0 To res.Length - 1
@@ -767,11 +764,9 @@ Public Class frmBlogMain
 
         proxy.Url = CType(cProxy.proxyReturn(BlogItems(blogName), blogID, ""), String)
 
-        Dim res As Object
-
         Try
 
-            res = proxy.getRecentPosts(blogID, userName, password, num)
+            proxy.getRecentPosts(blogID, userName, password, num)
             Return True
 
         Catch ex As CookComputing.XmlRpc.XmlRpcFaultException
@@ -1003,7 +998,6 @@ Public Class frmBlogMain
         Dim ctrl() As Control
         ctrl = GetAllControls(Me)
 
-        Dim s As String = ""
         For Each C As Control In ctrl
 
             ' GetType Is compares exact types, so a LinkLabel never enters the Label branch and a
@@ -1259,7 +1253,6 @@ Public Class frmBlogMain
         Try
             Dim selArr() As String = sel.Split(","c)
             Dim s As String
-            Dim honbun As String = CStr(txtHonbun.Text)
             Dim okFlg As Boolean = True
             Dim rstMsg As String = String.Empty
 
@@ -1307,10 +1300,10 @@ Public Class frmBlogMain
                     ' to this blog and replaced by the returned URL. If any upload fails, nothing
                     ' is posted to this blog.
                     s = blogPicSend(selArr(i), _
-                                    CStr(m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Id(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1)), _
-                                    CStr(m_SettingName.BlgPerData(blgIndexRe(selArr(i))).UserName(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1)), _
-                                    CStr(m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Password(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1)), _
-                                    CStr(txtHonbun.Text), okFlg)
+                                    m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Id(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
+                                    m_SettingName.BlgPerData(blgIndexRe(selArr(i))).UserName(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
+                                    m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Password(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
+                                    txtHonbun.Text, okFlg)
 
                     If okFlg = False Then
                         If Not String.IsNullOrEmpty(rstMsg) Then rstMsg = rstMsg & vbCrLf
@@ -1320,9 +1313,9 @@ Public Class frmBlogMain
                         '特殊文字置き換え
                         s = specialStrRep(s)
                         blogSend(selArr(i), _
-                                    CStr(m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Id(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1)), _
-                                    CStr(m_SettingName.BlgPerData(blgIndexRe(selArr(i))).UserName(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1)), _
-                                    CStr(m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Password(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1)), _
+                                    m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Id(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
+                                    m_SettingName.BlgPerData(blgIndexRe(selArr(i))).UserName(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
+                                    m_SettingName.BlgPerData(blgIndexRe(selArr(i))).Password(Integer.Parse(selArr(i).Substring(selArr(i).Length - 1)) - 1), _
                                     s, okFlg)
 
                         If okFlg = True Then
@@ -1433,8 +1426,6 @@ Public Class frmBlogMain
             Dim f As FileStream
             Dim resStruct As XmlRpcStruct
 
-            Dim cnt As Long
-
             ' 画像の種類を判定(BMPはJpegに変換)
             If StrConv(Path.GetExtension(fn), VbStrConv.Lowercase) = ".jpg" Or StrConv(Path.GetExtension(fn), VbStrConv.Lowercase) = ".jpeg" Then
                 picFile.type = "image/jpeg"
@@ -1464,7 +1455,7 @@ Public Class frmBlogMain
             ' Reads the whole file into one buffer.
             f = New FileStream(fn, FileMode.Open, FileAccess.Read)
             ReDim buf(CInt(f.Length - 1))
-            cnt = f.Read(buf, 0, CInt(f.Length))
+            f.Read(buf, 0, CInt(f.Length))
 
             f.Close()
 

@@ -165,7 +165,7 @@ Public Class frmBlogSentaku
             Next
             If sChooseBlog.EndsWith(",") Then   '末尾が削除
                 ' With nothing checked, an empty value is written.
-                sChooseBlog = sChooseBlog.TrimEnd(CType(",", Char))
+                sChooseBlog = sChooseBlog.TrimEnd(","c)
             End If
 
             ' This must be the same per machine and user path that CheckRead reads, for example
@@ -194,7 +194,7 @@ Public Class frmBlogSentaku
         'iniファイル読込
         GetPrivateProfileString(ApName, KeyName, Defaults, strTemp, Len(strTemp), Filename)
         'バッファのString部分を取得(NULL以降取り除く)
-        GetIni = Microsoft.VisualBasic.Left(strTemp, InStr(strTemp, Chr(0)) - 1)
+        GetIni = Microsoft.VisualBasic.Left(strTemp, InStr(strTemp, vbNullChar) - 1)
     End Function
     Public Sub PutIni(ByVal ApName As String, ByVal KeyName As String, ByVal Param As String, ByVal Filename As String)
         WritePrivateProfileString(ApName, KeyName, Param, Filename)
