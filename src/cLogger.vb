@@ -34,8 +34,8 @@ Public Class cLogger
 
     Private Sub FileLogWrite(ByVal msg As String, ByVal mtype As String, Optional ByVal ErrMsg As String = "")
 
-        Dim aa As String = Replace(Format(Now.Date, "yyyy/MM/dd"), "/", "_")
-        Dim strLogFilePath As String = frmBlogMain.DirName & aa & "_blog.log"
+        Dim strLogDate As String = Replace(Format(Now.Date, "yyyy/MM/dd"), "/", "_")
+        Dim strLogFilePath As String = frmBlogMain.DirName & strLogDate & "_blog.log"
         'ログファイルのパスを指定
 
         Using sw As New System.IO.StreamWriter(strLogFilePath, True, System.Text.Encoding.GetEncoding(932))

@@ -740,11 +740,7 @@ Public Class frmBlogMain
         Catch ex As CookComputing.XmlRpc.XmlRpcFaultException
             Return Nothing
         Catch ex As CookComputing.XmlRpc.XmlRpcServerException
-            If blogName.StartsWith("JUGEM") = True Then
-                Return Nothing
-            Else
-                Return Nothing
-            End If
+            Return Nothing
         Catch ex As Exception
             MsgBox("エラーが発生しました。" & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "エラー")
             Call cLogger.LogWrite("エラー", cLogger.MessageType.Fatal, ex)
